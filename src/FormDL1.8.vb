@@ -360,7 +360,7 @@ Partial Public Class FormDL1
                             ' each side.
                             ObjetoRS232.Close()
                             Thread.Sleep(100)
-                            ObjetoRS232.configura(CInt(NumericUpDownPort.Value), CPuertoSerie.baudios.b19200, CPuertoSerie.paridad.Ninguna, CPuertoSerie.bitsStop.bit1, 3, 10)
+                            ObjetoRS232.configura(CInt(NumericUpDownPort.Value), CPuertoSerie.baudios.velocidad19200, CPuertoSerie.paridad.Ninguno, CPuertoSerie.bitsStop.Bits1, 3, 10)
                             ObjetoRS232.Open()
                             Thread.Sleep(100)
                             ProgressBarDownloadDB.Value = 0
