@@ -128,12 +128,6 @@ Public NotInheritable Class Bench
         Next
     End Sub
 
-    Public ReadOnly Property Unanswered As Integer
-        Get
-            Return Answers.Count
-        End Get
-    End Property
-
     Private Sub Answerer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Answerer.Tick
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If dialog IsNot Form AndAlso dialog.Visible AndAlso Answers.Count > 0 AndAlso Answered.Add(dialog) Then
@@ -183,11 +177,9 @@ Public NotInheritable Class Bench
     Public Function Received() As Byte()
         Using far As New FileStream(Device, FileMode.Open, FileAccess.Read)
             Dim buffer(4095) As Byte
-            Dim count As Integer = 0
             Dim task As IAsyncResult = far.BeginRead(buffer, 0, buffer.Length, Nothing, Nothing)
             PumpUntil(Function() task.IsCompleted, 5, "bytes from the form")
-            count = far.EndRead(task)
-            Return buffer.Take(count).ToArray()
+            Return buffer.Take(far.EndRead(task)).ToArray()
         End Using
     End Function
 
