@@ -7,8 +7,9 @@ Partial Public Class FormDL1
 
     Private Sub FormDL1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ObjetoRS232 = New PuertoSerie.CPuertoSerie
-        ' Zero sets no practical length limit, so long record downloads fit.
-        RichTextBoxDB.MaxLength = 0
+        ' The largest limit, so long record downloads fit; zero would mean the rich text default of
+        ' about 64K characters.
+        RichTextBoxDB.MaxLength = Integer.MaxValue
 
         indice = 0
 

@@ -73,7 +73,7 @@ Partial Public Class FormDL1
                     ' with Hex would change the stored text for any value of 10 or above.
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "PANEL CALLING TO MON"
-                    Origen = "PANEL:" & Add_Cero(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Origen = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
                     ' Primera_linea_R builds only the screen line. It is separate from the six
@@ -90,7 +90,7 @@ Partial Public Class FormDL1
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "CALL THROUGH SB TO MON"
-                    Origen = "PANEL:" & Add_Cero(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Origen = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
                     Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))

@@ -7,10 +7,17 @@ Partial Public Class FormDL1
 
 #Region "Format and Control"
     ''' <summary>
-    ''' Disconnects first so the unit gets the /D frame and the port is closed before the
+    ''' Stops a running download first, through its own Stop, so its file or table is closed
+    ''' whole; then disconnects so the unit gets the /D frame and the port is closed before the
     ''' application exits.
     ''' </summary>
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
+        If cmdDownloadDB.Text = "Stop" Then
+            Call cmdDownloadDB_Click(sender, e)
+        End If
+        If cmdDelayedDownload.Text = "Stop" Then
+            Call cmdDelayedDownload_Click(sender, e)
+        End If
         If ObjetoRS232.Opened Then
             Call cmdDisconnect_Click(sender, e)
         End If
@@ -18,6 +25,12 @@ Partial Public Class FormDL1
     End Sub
 
     Private Sub cmdExit2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit2.Click
+        If cmdDownloadDB.Text = "Stop" Then
+            Call cmdDownloadDB_Click(sender, e)
+        End If
+        If cmdDelayedDownload.Text = "Stop" Then
+            Call cmdDelayedDownload_Click(sender, e)
+        End If
         If ObjetoRS232.Opened Then
             Call cmdDisconnect_Click(sender, e)
         End If
@@ -315,11 +328,7 @@ Partial Public Class FormDL1
                         Cadena = fileName
                         Label12.Text = "File will be saved at: " & Cadena
                         LblFile.Text = Cadena
-                        cmdDownloadDB.Text = "Stop"
-                        Descargar_Registros = True
-                        Primer_Registro = True
                         If saveFileDialog1.FilterIndex() = 2 Then
-                            FICHERO_ACCESS = True
                             ' Copies the template DataLogger.mdb, looked up relative to the
                             ' working directory, over the chosen file so the Jet connection opens
                             ' a copy of the template.
@@ -329,14 +338,21 @@ Partial Public Class FormDL1
                                 Cmd.Connection = oConexion
                                 oConexion.ConnectionString = "Provider=Microsoft.Jet.OleDb.4.0; data source= " & Cadena & ";"
                                 oConexion.Open()
+                                FICHERO_ACCESS = True
                             Catch ex As Exception
                                 MsgBox("Open Access DB Error. " & ex.Message, , "Data-logger v1.0")
+                                Exit Sub
                             End Try
                         Else
                             ' The file was just truncated by OpenFile, so appending starts from an
                             ' empty file.
                             Archivo_aux = File.AppendText(Cadena)
                         End If
+                        ' The download is marked as running only once its file is open, so an
+                        ' error above leaves none pending.
+                        cmdDownloadDB.Text = "Stop"
+                        Descargar_Registros = True
+                        Primer_Registro = True
 
                         Timer1.Start()
                         Call Enviar_Comando(trama)

@@ -113,6 +113,7 @@ Partial Public Class FormDL1
             Cmd.ExecuteNonQuery()
             oConexion.Close()
         Catch Ex As Exception
+            oConexion.Close()
             MsgBox("DB Creation Error: " & Ex.Message, MsgBoxStyle.OkOnly, Title:="Data-Logger v1.0")
         End Try ' fin try-catch
     End Sub
@@ -192,11 +193,12 @@ Partial Public Class FormDL1
             End If
             TEMPORIZADA = False
             ' FICHERO_ACCESS decides which output is open, the Access connection or the text
-            ' writer, so only that one is closed.
+            ' writer, so only that one is closed. A checksum error clears FICHERO_ACCESS, and the
+            ' writer may then never have been made.
             If FICHERO_ACCESS = True Then
                 FICHERO_ACCESS = False
                 oConexion.Close()
-            Else
+            ElseIf Archivo_aux IsNot Nothing Then
                 Archivo_aux.Close()
             End If
             ProgressBarDelayedD.Value = 0 ' 0 minutos
@@ -251,17 +253,21 @@ Partial Public Class FormDL1
                         ' choice is treated as a text file.
                         If saveFileDialog1.FilterIndex = 2 Then ' el fichero de destino es Access
                             Me.FICHERO_ACCESS = True
-                            ' This overwrites the file the dialog just created with the
-                            ' DataLogger.mdb template from the working directory, which must
-                            ' already hold Tabla1.
-                            FileCopy("DataLogger.mdb", NombreFichero) 'copiamos una BD vacía al directorio de destino que nos haya especificado el usuario
                             Try ' Creamos el objeto de conexión con la BD MSAccess
                                 oConexion = New OleDbConnection()
+                                ' This overwrites the file the dialog just created with the
+                                ' DataLogger.mdb template from the working directory, which must
+                                ' already hold Tabla1.
+                                FileCopy("DataLogger.mdb", NombreFichero) 'copiamos una BD vacía al directorio de destino que nos haya especificado el usuario
                                 Cmd.Connection = oConexion
                                 oConexion.ConnectionString = "Provider=Microsoft.Jet.OleDb.4.0; data source= " & Cadena & ";"
                                 oConexion.Open()
                             Catch Ex As Exception
                                 MsgBox("Open Access DB Error. " & Ex.Message, MsgBoxStyle.OkOnly, Title:="Data-logger v1.0")
+                                ' Stop undoes what was set above, so no cycle starts without its
+                                ' database.
+                                cmdDelayedDownload_Click(sender, e)
+                                Exit Sub
                             End Try ' fin try-catch
                         Else ' El fichero de destino es TXT
                             ' Opens in append mode, so an existing text file keeps its contents

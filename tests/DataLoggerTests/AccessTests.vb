@@ -36,7 +36,7 @@ Public Class AccessTests
             bench.Press("cmdDownloadDB")
             bench.PumpUntil(Function() bench.Status.StartsWith("Download process finished"), 10, "the download")
             Assert.Equal({"2026/12/01|08:30:05|1|INITIALIZATION|-|-",
-                          "2026/12/01|09:15:20|1|PANEL CALLING TO MON|PANEL:02|SDL:001 - MON:007",
+                          "2026/12/01|09:15:20|1|PANEL CALLING TO MON|PANEL:002|SDL:001 - MON:007",
                           "2026/12/01|09:15:45|1|MONITOR OPENS DOOR OF PANEL|SDL:001 - MON:007|PANEL:002",
                           "2026/12/01|09:16:10|1|END OF COMMUNICATION|-|-",
                           "2026/12/02|18:05:00|1|LINE ENGAGED MON & SB|SDL:003 - MON:004|-",
@@ -58,6 +58,42 @@ Public Class AccessTests
             Assert.Equal(7, found.Count)
             Assert.Equal("2026/12/03|07:00:00|1|CLOCK SET TO|DATE: 26/12/03|TIME: 07:00:30", found(5))
             Assert.EndsWith("|1|INITIALIZATION|-|-", found(6))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithoutItsTemplateAnAccessDownloadGivesItsErrorAndLeavesNoDownloadPending()
+        Using bench As New Bench()
+            bench.Connect()
+            IO.File.Move("DataLogger.mdb", "DataLogger.mdb.aside")
+            Try
+                bench.Expect(Bench.Click("OK"), Bench.Choose(LoggerTests.NewFile(".mdb"), ACCESS), Bench.Click("OK"))
+                bench.Press("cmdDownloadDB")
+            Finally
+                IO.File.Move("DataLogger.mdb.aside", "DataLogger.mdb")
+            End Try
+            Assert.StartsWith("Saving DB Error.", bench.Messages(1))
+            Assert.Equal("Download DB", bench.Item(Of Button)("cmdDownloadDB").Text)
+            bench.Press("cmdCheckCLK")
+            bench.DoAfterReply()
+            Assert.EndsWith("CLOCK checked successfully.", bench.Status)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitAfterABadChecksumInADelayedAccessDownloadEnds()
+        Using bench As New Bench(0)
+            LoggerTests.ConnectAsTheLogger(bench)
+            DelayedDownloadTests.StartDelayed(bench, LoggerTests.NewFile(".mdb"), 10, ACCESS)
+            Assert.Equal(New Byte() {&H56, 0}, bench.Received())
+            Dim bad() As Byte = LoggerTests.Record(&H26, &H12, 1, 8, &H30, 5, 1, 51)
+            bad(32) = CByte(bad(32) Xor 1)
+            bench.Expect(Bench.Click("OK"))
+            bench.Send(New Byte() {&H56, 1, 0}.Concat(bad).ToArray())
+            bench.PumpUntil(Function() bench.Messages.Count = 1, 10, "the checksum error")
+            bench.ShowTab(0)
+            bench.Press("cmdExit")
+            bench.PumpUntil(Function() bench.Form.IsDisposed, 5, "the window to close")
         End Using
     End Sub
 

@@ -207,7 +207,7 @@ Public Class LoggerTests
     ''' <summary>
     ''' A 33-byte record with these bytes from position 2 and its checksum in byte 32.
     ''' </summary>
-    Private Shared Function Record(ByVal ParamArray data() As Byte) As Byte()
+    Friend Shared Function Record(ByVal ParamArray data() As Byte) As Byte()
         Dim frame(32) As Byte
         data.CopyTo(frame, 2)
         frame(32) = CByte((256 - frame.Take(32).Sum(Function(b) CInt(b)) Mod 256) Mod 256)
