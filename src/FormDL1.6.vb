@@ -16,11 +16,11 @@ Partial Public Class FormDL1
         ' Bytes 2 to 4 hold the date and 5 to 7 the time, byte 8 the data logger number and byte 9
         ' the event code. Bytes 10 to 15 hold data whose meaning depends on the event. Bytes 0 and
         ' 1 only count toward the checksum.
-        Dim N_aux As Integer = 0
+        Dim Chksum As Integer = 0
 
-        Dim Primera_linea As String
-        Dim Error_aux As Boolean = False
-        Dim Primera_linea_R As String
+        Dim Century As String
+        Dim Chksum_OK As Boolean = False
+        Dim Cadena As String
 
         ' Not on a Byte gives 255 minus the byte, so each term is 256 minus that byte. Over 32
         ' bytes the loop therefore totals 8192 minus the byte sum, which stays well inside Integer
@@ -29,32 +29,31 @@ Partial Public Class FormDL1
         ' Example: if bytes 0 to 31 sum to 4660, the low byte is 52 and the expected checksum byte
         ' is 204.
         For i As Integer = 0 To 31
-            N_aux = N_aux + (Not Trama_Recibida(i)) + 1
+            Chksum = Chksum + (Not Trama_Recibida(i)) + 1
         Next
 
         ' Only the low eight bits are compared with byte 32. When the byte sum is already a
         ' multiple of 256 the mask gives 0, so a checksum byte of 0 is the expected value in that
         ' case.
-        N_aux = N_aux And 255
+        Chksum = Chksum And 255
 
-        ' Error_aux ends up True when the checksum matches, not when it fails. The decoding branch
-        ' below runs only in that case.
-        If N_aux = Trama_Recibida(32) Then
-            Error_aux = True
+        ' The decoding branch below runs only when the checksum matches.
+        If Chksum = Trama_Recibida(32) Then
+            Chksum_OK = True
         Else
-            Error_aux = False
+            Chksum_OK = False
         End If
 
-        If Error_aux Then
+        If Chksum_OK Then
 
             ' Date and time bytes are printed with Hex, so each byte is read as two BCD digits:
             ' 0x12 prints as 12 and 0x07 as 7. The year test compares the raw byte. A BCD year
             ' from 0x10 upward is 16 or more and takes "20" as prefix. Years 0x00 to 0x09 print as
             ' a single digit and take "200", so the year still comes out with four digits.
             If (Trama_Recibida(2) >= 10) Then
-                Primera_linea = "20"
+                Century = "20"
             Else
-                Primera_linea = "200"
+                Century = "200"
             End If
 
             ' CType does not check that the byte is a defined Evento value, so any unlisted code
@@ -66,7 +65,7 @@ Partial Public Class FormDL1
                     ' Fecha and Hora repeat the same bytes and formatting as the date and time at
                     ' the start of the screen line. A change to one must be made in the other and
                     ' in every case of this Select.
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     ' Unlike the date and time, byte 8 and the device numbers in bytes 10 to 12
                     ' are concatenated as decimal, so they are plain binary values. Printing them
@@ -76,58 +75,57 @@ Partial Public Class FormDL1
                     Origen = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
-                    ' Primera_linea_R builds only the screen line. It is separate from the six
-                    ' fields stored in the table, and a vbLf is added after the Select for every
-                    ' event.
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   PANEL:" & Add_Cero(Trama_Recibida(10)) & Trama_Recibida(10)
-                    Primera_linea_R = Primera_linea_R & "   CALLING TO MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
+                    ' Cadena builds only the screen line. It is separate from the six fields
+                    ' stored in the table, and a vbLf is added after the Select for every event.
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   PANEL:" & Add_Cero(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & "   CALLING TO MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
                 Case Evento.LLAMADA_placa_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "CALL THROUGH SB TO MON"
                     Origen = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   PANEL:" & Add_Cero(Trama_Recibida(10)) & Trama_Recibida(10)
-                    Primera_linea_R = Primera_linea_R & "   CALLING THROUGH SWITCHBOARD TO MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   PANEL:" & Add_Cero(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & "   CALLING THROUGH SWITCHBOARD TO MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
                 Case Evento.LLAMADA_csj_mon
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "SB CALLING TO MON"
                     Origen = "-"
                     Destino = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   SWITCHBOARD CALLING TO MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   SWITCHBOARD CALLING TO MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
                 Case Evento.LLAMADA_mon_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "MON CALLING TO SB"
                     Origen = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
-                    Primera_linea_R = Primera_linea_R & "   CALLING TO SWITHCBOARD"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
+                    Cadena = Cadena & "   CALLING TO SWITHCBOARD"
 
                 Case Evento.LLAMADA_csj_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "SB CALLING TO SB"
@@ -135,42 +133,42 @@ Partial Public Class FormDL1
                     Origen = "SB:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SB:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   SWITCHBOARD:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
-                    Primera_linea_R = Primera_linea_R & "   CALLING TO SWITCHBOARD:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   SWITCHBOARD:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & "   CALLING TO SWITCHBOARD:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
 
                 Case Evento.LINEA_OCUPADA_placa_mon
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "LINE ENGAGED PANEL & MON"
                     Origen = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   LINE_ENGAGED BETWEEN PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
-                    Primera_linea_R = Primera_linea_R & "   AND MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   LINE_ENGAGED BETWEEN PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & "   AND MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
 
                 Case Evento.LINEA_OCUPADA_placa_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "LINE ENGAGED PANEL & SB"
                     Origen = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   LINE_ENGAGED BETWEEN PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
-                    Primera_linea_R = Primera_linea_R & "   AND SWITCHBOARD"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   LINE_ENGAGED BETWEEN PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & "   AND SWITCHBOARD"
 
                 Case Evento.LINEA_OCUPADA_mon_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "LINE ENGAGED MON & SB"
@@ -180,148 +178,148 @@ Partial Public Class FormDL1
                     Origen = "SDL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10) & " - MON:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   LINE_ENGAGED BETWEEN MONITOR:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10) & "-" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
-                    Primera_linea_R = Primera_linea_R & "   AND SWITCHBOARD"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   LINE_ENGAGED BETWEEN MONITOR:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10) & "-" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
+                    Cadena = Cadena & "   AND SWITCHBOARD"
 
                 Case Evento.LINEA_OCUPADA_csj_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "LINE ENGAGED SB & SB"
                     Origen = "SB:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
                     Destino = "SB:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   LINE_ENGAGED BETWEEN SWITCHBOARD:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
-                    Primera_linea_R = Primera_linea_R & "   AND SWITCHBOARD:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   LINE_ENGAGED BETWEEN SWITCHBOARD:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & "   AND SWITCHBOARD:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11)
 
                 Case Evento.LINEA_LIBRE
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "END OF COMMUNICATION"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   END OF COMMUNICATION"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   END OF COMMUNICATION"
 
                 ' For door openings the monitor goes in Origen and the panel in Destino, the
                 ' reverse of the call events, where the panel is the origin.
                 Case Evento.ABREPUERTAS_placa_mon
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "MONITOR OPENS DOOR OF PANEL"
                     Origen = "SDL:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & " - MON:" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
                     Destino = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
-                    Primera_linea_R = Primera_linea_R & "   OPENS DOOR OF PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   MONITOR:" & Add_Ceros(Trama_Recibida(11)) & Trama_Recibida(11) & "-" & Add_Ceros(Trama_Recibida(12)) & Trama_Recibida(12)
+                    Cadena = Cadena & "   OPENS DOOR OF PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
 
                 Case Evento.ABREPUERTAS_placa_csj
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "SB OPENS DOOR OF PANEL"
                     Origen = "-"
                     Destino = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   SWITCHBOARD OPENS DOOR OF PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   SWITCHBOARD OPENS DOOR OF PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
 
                 Case Evento.AUTOENCENDIDO
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "SELF START OF PANEL"
                     Origen = "-"
                     Destino = "PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   SELF START OF PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   SELF START OF PANEL:" & Add_Ceros(Trama_Recibida(10)) & Trama_Recibida(10)
 
                 Case Evento.RESET
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "RESET"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   RESET"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   RESET"
 
                 Case Evento.INICIO_BD
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "INITIALIZATION"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   INITIALIZATION"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   INITIALIZATION"
 
                 Case Evento.CONEXION_HOST
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "HOST CONNECTION"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   HOST CONNECTION"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   HOST CONNECTION"
 
                 Case Evento.DESCONEXION_HOST
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "HOST DISCONNECTION"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   HOST DISCONNECTION"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   HOST DISCONNECTION"
 
                 Case Evento.DESCARGA
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "DOWNLOAD"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   DOWNLOAD"
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   DOWNLOAD"
 
                 Case Evento.SINCRONIZACION
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "CLOCK SET TO"
@@ -332,31 +330,31 @@ Partial Public Class FormDL1
                     Origen = "DATE: " & Hex(Trama_Recibida(10)) & "/" & Add_Cero(Trama_Recibida(11)) & Hex(Trama_Recibida(11)) & "/" & Add_Cero(Trama_Recibida(12)) & Hex(Trama_Recibida(12))
                     Destino = "TIME: " & Add_Cero(Trama_Recibida(13)) & Hex(Trama_Recibida(13)) & ":" & Add_Cero(Trama_Recibida(14)) & Hex(Trama_Recibida(14)) & ":" & Add_Cero(Trama_Recibida(15)) & Hex(Trama_Recibida(15))
 
-                    Primera_linea_R = Primera_linea_R & Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
-                    Primera_linea_R = Primera_linea_R & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
-                    Primera_linea_R = Primera_linea_R & "   CLOCK SET TO:   " & Hex(Trama_Recibida(10)) & "/" & Add_Cero(Trama_Recibida(11)) & Hex(Trama_Recibida(11)) & "/" & Add_Cero(Trama_Recibida(12)) & Hex(Trama_Recibida(12))
-                    Primera_linea_R = Primera_linea_R & "   " & Add_Cero(Trama_Recibida(13)) & Hex(Trama_Recibida(13)) & ":" & Add_Cero(Trama_Recibida(14)) & Hex(Trama_Recibida(14)) & ":" & Add_Cero(Trama_Recibida(15)) & Hex(Trama_Recibida(15))
+                    Cadena = Cadena & Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
+                    Cadena = Cadena & "   LOG:" & Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
+                    Cadena = Cadena & "   CLOCK SET TO:   " & Hex(Trama_Recibida(10)) & "/" & Add_Cero(Trama_Recibida(11)) & Hex(Trama_Recibida(11)) & "/" & Add_Cero(Trama_Recibida(12)) & Hex(Trama_Recibida(12))
+                    Cadena = Cadena & "   " & Add_Cero(Trama_Recibida(13)) & Hex(Trama_Recibida(13)) & ":" & Add_Cero(Trama_Recibida(14)) & Hex(Trama_Recibida(14)) & ":" & Add_Cero(Trama_Recibida(15)) & Hex(Trama_Recibida(15))
 
                 ' The database row still gets the frame's date, time and logger number. The screen
                 ' line, however, shows only the event label, with no date, time or logger.
                 Case Else
-                    Fecha = Primera_linea & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
+                    Fecha = Century & Hex(Trama_Recibida(2)) & "/" & Add_Cero(Trama_Recibida(3)) & Hex(Trama_Recibida(3)) & "/" & Add_Cero(Trama_Recibida(4)) & Hex(Trama_Recibida(4))
                     Hora = Add_Cero(Trama_Recibida(5)) & Hex(Trama_Recibida(5)) & ":" & Add_Cero(Trama_Recibida(6)) & Hex(Trama_Recibida(6)) & ":" & Add_Cero(Trama_Recibida(7)) & Hex(Trama_Recibida(7))
                     DataLogger = Add_Cero(Trama_Recibida(8)) & Trama_Recibida(8)
                     TipoEvento = "UNKNOWN EVENT"
                     Origen = "-"
                     Destino = "-"
 
-                    Primera_linea_R = Primera_linea_R & "UNKNOWN EVENT"
+                    Cadena = Cadena & "UNKNOWN EVENT"
             End Select
 
-            Primera_linea_R = Primera_linea_R & vbLf
+            Cadena = Cadena & vbLf
 
             ' Once Longitud_DB reaches 1500 the line is no longer appended to the box. The insert
             ' below still runs, so the table receives every frame that passed the checksum.
             If Longitud_DB < 1500 Then
-                RichTextBoxDB.Text = RichTextBoxDB.Text & Primera_linea_R
+                RichTextBoxDB.Text = RichTextBoxDB.Text & Cadena
             End If
 
             Try
