@@ -491,7 +491,7 @@ Partial Public Class FormDL1
     ''' </summary>
     Private Sub cmdGhost_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGhost.Click
         Dim d As Byte
-        Dim d_leido As Byte
+        Dim Century As String
 
         Timer1.Stop()
         Recepcion_OK = False
@@ -561,11 +561,11 @@ Partial Public Class FormDL1
                 ' leading zero, so years below 10 get "200" and others "20"; e.g. &H07 shows 2007
                 ' and &H15 shows 2015.
                 If Comando_DL(1) >= 10 Then
-                    d_leido = "20"
+                    Century = "20"
                 Else
-                    d_leido = "200"
+                    Century = "200"
                 End If
-                LblCheckDate.Text = d_leido & Hex(Comando_DL(1)) & " / " & Hex(Comando_DL(2)) & " / " & Hex(Comando_DL(3))
+                LblCheckDate.Text = Century & Hex(Comando_DL(1)) & " / " & Hex(Comando_DL(2)) & " / " & Hex(Comando_DL(3))
                 LblCheckTime.Text = Hex(Comando_DL(4)) & ":" & Hex(Comando_DL(5)) & ":" & Hex(Comando_DL(6))
                 StatusBar1.Text = "Data-Logger " & NumericUpDownID.Value & " CLOCK checked successfully."
             Else
