@@ -1,10 +1,6 @@
 Partial Public Class FormDL1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Private Sub FormDL1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ObjetoRS232 = New PuertoSerie.CPuertoSerie
         ' The largest limit, so long record downloads fit; zero would mean the rich text default of

@@ -8,12 +8,6 @@ Imports System.Threading
 Partial Public Class FormDL1
 	Inherits System.Windows.Forms.Form
 
-#Region " Código generado por el Diseñador de Windows Forms "
-	#End Region
-
-#Region " PROPIEDADES "
-#End Region
-
 #Region " GUI HANDLERS "
 
     Private Sub cmdSaveDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSaveDB.Click
@@ -465,9 +459,6 @@ Partial Public Class FormDL1
         DESCARGA = 54
         SINCRONIZACION = 55
     End Enum
-#End Region
-
-#Region " LOCAL VARS "
 #End Region
 
 End Class
