@@ -503,7 +503,7 @@ Partial Public Class FormDL1
             cmdDisconnect.Enabled = True
             ' The connect reply is four bytes: the unit ID echoed, &H4C, then used memory low byte
             ' first.
-            If Comando_DL(0) = CByte(NumericUpDownID.Value) Then
+            If Comando_DL(0) = NumericUpDownID.Value Then
                 StatusBar1.Text = "Connection ESTABLISHED with Data-Logger " & NumericUpDownID.Value & " in COM Port " & NumericUpDownPort.Value
                 Timer2.Start()
                 If Comando_DL(1) = &H4C Then

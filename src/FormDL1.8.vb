@@ -308,9 +308,7 @@ Partial Public Class FormDL1
     End Sub
 
     Private Sub Timer5_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer5.Tick
-        ' Index 32 gives 33 elements, one full record, but the array is replaced by whatever Read
-        ' returns.
-        Dim byteEntrada(32) As Byte
+        Dim byteEntrada() As Byte
         If Descargar_Registros = True Then
             byteEntrada = ObjetoRS232.Read(33)
             Thread.Sleep(2)
@@ -360,7 +358,7 @@ Partial Public Class FormDL1
                             ' each side.
                             ObjetoRS232.Close()
                             Thread.Sleep(100)
-                            ObjetoRS232.configura(CInt(NumericUpDownPort.Value), CPuertoSerie.baudios.velocidad19200, CPuertoSerie.paridad.Ninguno, CPuertoSerie.bitsStop.Bits1, 3, 10)
+                            ObjetoRS232.configura(NumericUpDownPort.Value, CPuertoSerie.baudios.velocidad19200, CPuertoSerie.paridad.Ninguno, CPuertoSerie.bitsStop.Bits1, 3, 10)
                             ObjetoRS232.Open()
                             Thread.Sleep(100)
                             ProgressBarDownloadDB.Value = 0
@@ -393,7 +391,7 @@ Partial Public Class FormDL1
                                     ' The array has two elements; only the first is set to "B", so
                                     ' the second stays 0 when it is sent.
                                     Dim comando(1) As Byte ' Así tenemos un array de 2 bytes: comando(0) y comando(1)
-                                    comando(0) = CType(Asc("B"), Byte)
+                                    comando(0) = Asc("B")
                                     Enviar_Comando(comando)
                                     Thread.Sleep(100)
                                     Me.Borrado_auto = True
